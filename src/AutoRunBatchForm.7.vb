@@ -448,10 +448,10 @@ Partial Public Class AutoRunBatchForm
                 .mintKosTime = Format(Now, "HHmmss")
                 .mintTNMTNO = gintIni端末
                 .mstrPGMID = gstrPGMID
+                Fnc予約売価_To_LastSiire = .Fnc最終仕入書込み()
             Else
                 Fnc予約売価_To_LastSiire = False
             End If
-            Fnc予約売価_To_LastSiire = .Fnc最終仕入書込み()
         End With
 
     End Function

@@ -45,7 +45,7 @@ Partial Public Class AutoRunBatchForm    'クラス定義'
 
                 Case 12
 
-                    Sub処理実行()
+                    If fnc実行条件チェック() Then Sub処理実行()
 
             End Select
         End With
