@@ -72,7 +72,7 @@ Namespace Frmプリント範囲
         Public gobjCommDB As clsCommDB.mclsCommDB
 
         Public WithEvents CntHP As New cntHaedPanel86.cntHeadPanel86 With {.Location = New Point(0, 0), .Size = New Size(800, 80)}
-        Public WithEvents CntFP As New cntFkeyPanel86.cntFkeyPanel86 With {.Location = New Point(0, 480), .Size = New Size(800, 99)}
+        Public WithEvents CntFP As New cntFkeyPanel86.cntFkeyPanel86 With {.Location = New Point(0, 476), .Size = New Size(800, 93)}
         Public WithEvents txt店舗From As New NnsTextBox.NnsTextBox
         Public WithEvents txt店舗To As New NnsTextBox.NnsTextBox
         Public WithEvents txt日付From As New NnsTextBox.NnsTextBox
@@ -126,7 +126,7 @@ Namespace Frmプリント範囲
                 Dim lbl As New Label
                 lbl.Text = Trim(.mstrName)
                 lbl.Location = New Point(.mintPosX - 120, .mintPosY + 3)
-                lbl.AutoSize = True
+                lbl.Size = New Size(115, 20)
                 lbl.Visible = blnShow
                 Controls.Add(lbl)
                 txtFrom.Location = New Point(.mintPosX, .mintPosY)

@@ -21,7 +21,7 @@ Namespace cntHaedPanel86
             mlbl(1).Location = New Point(8, 50)
             mlbl(2).Location = New Point(100, 50)
             For i As Integer = 3 To 8
-                mlbl(i).Location = New Point(420 + ((i - 3) \ 2) * 120 + ((i - 3) Mod 2) * 60, 50)
+                mlbl(i).Location = New Point(400 + ((i - 3) \ 2) * 130 + ((i - 3) Mod 2) * 75, 50)
             Next
             mlbl(11).Location = New Point(420, 12)
         End Sub
