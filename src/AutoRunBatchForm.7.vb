@@ -363,11 +363,13 @@ Partial Public Class AutoRunBatchForm
                     ' A zero cost counts as no change here. Only nonzero DKINS and DKIN turn on
                     ' their flags and set their values, while UKINS and UKIN are always flagged.
                     If dROW("DKINS") = 0 Then
+                        .mbln有効(C_サイズF) = False
                     Else
                         .mbln有効(C_サイズF) = True
                         .mudtSYOHN(0).mdecDKINS = dROW("DKINS")
                     End If
                     If dROW("DKIN") = 0 Then
+                        .mbln有効(C_サイズT) = False
                     Else
                         .mbln有効(C_サイズT) = True
                         .mudtSYOHN(0).mdecDKIN = dROW("DKIN")
