@@ -20,7 +20,8 @@ Namespace FrmPassWord
             AcceptButton = mbtn
         End Sub
 
-        Private Sub FrmPassWord_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Shown
+        Private Sub FrmPassWord_VisibleChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Me.VisibleChanged
+            If Not Visible Then Exit Sub
             mtxt.Text = ""
             mtxt.Focus()
         End Sub
@@ -67,7 +68,11 @@ Namespace BatchProgram
             StartPosition = FormStartPosition.CenterScreen
         End Sub
 
-        Private Sub FrmBatchProgram_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Shown
+        Private Sub FrmBatchProgram_VisibleChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Me.VisibleChanged
+            If Visible Then BeginInvoke(New MethodInvoker(AddressOf sub実行))
+        End Sub
+
+        Private Sub sub実行()
             Console.WriteLine(Name & ",RunDate=" & PintRunDate & ",Tenpo=" & PintTenpo_S & "-" & PintTenpo_E &
                               ",TenpoBara=" & PstrTenpoBara & ",CD=" & PintCD_S & "-" & PintCD_E & ",AutoRun=" & PblnAutoRun)
             If PblnAutoRun Then DialogResult = DialogResult.Yes

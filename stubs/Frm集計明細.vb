@@ -59,7 +59,12 @@ Namespace Frm集計明細
             Next
         End Sub
 
-        Private Sub Frm集計明細_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Shown
+        ''' <summary>Aggregates each time the dialog is shown (Shown is raised only the first time).</summary>
+        Private Sub Frm集計明細_VisibleChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Me.VisibleChanged
+            If Visible Then BeginInvoke(New MethodInvoker(AddressOf sub集計))
+        End Sub
+
+        Private Sub sub集計()
             gblnCancel = Not fnc集計()
             Close()
         End Sub
@@ -70,8 +75,11 @@ Namespace Frm集計明細
         ''' </summary>
         Private Function fnc集計() As Boolean
             Dim strTOT As String = ""
+            Dim lstKBN As New List(Of String)
             For k As Integer = 1 To 50
-                If gPara取得(k).blnGetFlag Then strTOT &= " WHEN " & k & " THEN " & gPara取得(k).intTotal41
+                If Not gPara取得(k).blnGetFlag Then Continue For
+                strTOT &= " WHEN " & k & " THEN " & gPara取得(k).intTotal41
+                lstKBN.Add(CStr(k))
             Next
             strTOT = If(strTOT = "", "0", "CASE T.KBN" & strTOT & " ELSE 0 END")
             Dim strSIR As String = If(gPara取得(14).blnGetFlag, "CASE T.KBN WHEN 14 THEN 1 ELSE 0 END", "0")
@@ -88,7 +96,7 @@ Namespace Frm集計明細
                 "SUM((" & strTOT & ") * T.KOSU) AS TOT1_KOSU, SUM((" & strTOT & ") * T.DKEI) AS TOT1_DKEI, SUM((" & strTOT & ") * T.UKEI) AS TOT1_UKEI, " &
                 "SUM((" & strSIR & ") * T.KOSU) AS SIR_KOSU, SUM((" & strSIR & ") * T.DKEI) AS SIR_DKEI, SUM((" & strSIR & ") * T.UKEI) AS SIR_UKEI, " &
                 "MAX(" & strExists & ") AS ExistsSyohn FROM TRN T " &
-                "WHERE T.DDATE " & If(gPara基本(1).blnWhereFlag, "BETWEEN :DDATE_S AND :DDATE_E", "<= :DDATE_E") &
+                "WHERE T.KBN IN (" & String.Join(", ", lstKBN) & ") AND T.DDATE " & If(gPara基本(1).blnWhereFlag, "BETWEEN :DDATE_S AND :DDATE_E", "<= :DDATE_E") &
                 " AND T.TENPO BETWEEN :TENPO_S AND :TENPO_E AND T.JAN BETWEEN :JAN_S AND :JAN_E " &
                 "GROUP BY " & String.Join(", ", strGroup) & " ORDER BY " & String.Join(", ", strGroup)
             Try
