@@ -132,6 +132,28 @@ Public Class Harness
         Next
     End Sub
 
+    ''' <summary>Waits until the log holds the text.</summary>
+    Public Sub WaitLog(ByVal strText As String)
+        For i As Integer = 1 To 100
+            If Log().Contains(strText) Then Exit Sub
+            Threading.Thread.Sleep(200)
+        Next
+        Throw New TimeoutException(strText)
+    End Sub
+
+    Public ReadOnly Property Running As Boolean
+        Get
+            Return Not mproc.HasExited
+        End Get
+    End Property
+
+    ''' <summary>Clicks into a box of the range dialog (x, y from its header's program id), as a user takes the keyboard back.</summary>
+    Public Sub ClickDialog(ByVal intX As Integer, ByVal intY As Integer)
+        Dim strWin As String = Xdotool("search --name H9707MK").Split(vbLf)(0).Trim()
+        Xdotool($"mousemove --window {strWin} {intX} {intY} click 1")
+        Threading.Thread.Sleep(500)
+    End Sub
+
     Private Function Xdotool(ByVal strArgs As String) As String
         Dim psi As New ProcessStartInfo("xdotool", strArgs) With {.RedirectStandardOutput = True, .RedirectStandardError = True, .UseShellExecute = False}
         Using p As Process = Process.Start(psi)
