@@ -61,11 +61,15 @@ Namespace BatchProgram
         Public PintTenpo_E As Integer
         Public PintCD_S As Integer
         Public PintCD_E As Integer
+        Private mbtn As New Button With {.Text = "閉じる", .Location = New Point(12, 12), .DialogResult = DialogResult.Cancel}
 
         Public Sub New(ByVal strName As String)
             Name = strName
             Text = strName
             StartPosition = FormStartPosition.CenterScreen
+            ClientSize = New Size(240, 48)
+            Controls.Add(mbtn)
+            CancelButton = mbtn
         End Sub
 
         Private Sub FrmBatchProgram_VisibleChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Me.VisibleChanged

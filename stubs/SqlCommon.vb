@@ -55,6 +55,22 @@ Friend Module SqlCommon
         End Try
     End Function
 
+    ''' <summary>Runs the statements in one transaction with the same parameters; on an error rolls back and returns False.</summary>
+    Friend Function fncExecAll(ByVal cnn As OracleConnection, ByVal aryPara() As Object, ByVal ParamArray arySQL() As String) As Boolean
+        Dim trn As OracleTransaction = cnn.BeginTransaction()
+        Try
+            For Each strSQL As String In arySQL
+                fncExec(cnn, strSQL, aryPara)
+            Next
+            trn.Commit()
+            Return True
+        Catch ex As Exception
+            Console.Error.WriteLine(ex.Message)
+            trn.Rollback()
+            Return False
+        End Try
+    End Function
+
     Friend Function fncToday() As Integer
         Return CInt(Now.ToString("yyyyMMdd"))
     End Function

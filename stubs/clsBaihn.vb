@@ -53,44 +53,28 @@ Namespace clsBaihn
             Dim aryPara() As Object = {"KAISYA", mintKaisya, "TENPO", mintTENPO, "DENP", mintDENP, "KIJUNBI", mintKIJUNBI, "TANTO", mlngTANTO,
                                        "TNMTNO", mintTNMTNO, "PGMID", mstrPGMID, "KOSDATE", fncToday(), "KOSTIME", fncTime()}
             Const C_明細 As String = "FROM BHNZAIHYO B WHERE B.KAISYA = :KAISYA AND B.TENPO = :TENPO AND B.DENP = :DENP"
-            If fncQuery(mcnnMate, "SELECT B.JAN " & C_明細 & " AND NOT EXISTS (SELECT 1 FROM SYOHN S " &
-                        "WHERE S.KAISYA = B.KAISYA AND S.TENPO = B.TENPO AND S.CD = B.JAN)", aryPara).Rows.Count > 0 Then Return False
-            Dim trn As OracleTransaction = mcnnMate.BeginTransaction()
-            Try
-                fncExec(mcnnMate, "UPDATE BHNZAIHYO SET BAIHENGAKU = (SELECT (BHNZAIHYO.UKIN - S.UKIN) * S.ZKOSU FROM SYOHN S " &
-                        "WHERE S.KAISYA = BHNZAIHYO.KAISYA AND S.TENPO = BHNZAIHYO.TENPO AND S.CD = BHNZAIHYO.JAN), " &
-                        "TEKIYO = 1, KIJUNBI = :KIJUNBI, TANTO = :TANTO, TNMTNO = :TNMTNO, PGMID = :PGMID " &
-                        "WHERE KAISYA = :KAISYA AND TENPO = :TENPO AND DENP = :DENP", aryPara)
-                fncExec(mcnnMate, "UPDATE SYOHN SET UKIN = (SELECT B.UKIN " & C_明細 & " AND B.JAN = SYOHN.CD), " &
-                        "KOSDATE = :KOSDATE, KOSTIME = :KOSTIME, TNMTNO = :TNMTNO, PGMID = :PGMID " &
-                        "WHERE KAISYA = :KAISYA AND TENPO = :TENPO AND CD IN (SELECT B.JAN " & C_明細 & ")", aryPara)
-                trn.Commit()
-                Return True
-            Catch ex As Exception
-                Console.Error.WriteLine(ex.Message)
-                trn.Rollback()
-                Return False
-            End Try
+            If fncFind(mcnnMate, "SELECT B.JAN " & C_明細 & " AND NOT EXISTS (SELECT 1 FROM SYOHN S " &
+                       "WHERE S.KAISYA = B.KAISYA AND S.TENPO = B.TENPO AND S.CD = B.JAN)", aryPara) IsNot Nothing Then Return False
+            Return fncExecAll(mcnnMate, aryPara,
+                "UPDATE BHNZAIHYO SET BAIHENGAKU = (SELECT (BHNZAIHYO.UKIN - S.UKIN) * S.ZKOSU FROM SYOHN S " &
+                "WHERE S.KAISYA = BHNZAIHYO.KAISYA AND S.TENPO = BHNZAIHYO.TENPO AND S.CD = BHNZAIHYO.JAN), " &
+                "TEKIYO = 1, KIJUNBI = :KIJUNBI, TANTO = :TANTO, TNMTNO = :TNMTNO, PGMID = :PGMID " &
+                "WHERE KAISYA = :KAISYA AND TENPO = :TENPO AND DENP = :DENP",
+                "UPDATE SYOHN SET UKIN = (SELECT B.UKIN " & C_明細 & " AND B.JAN = SYOHN.CD), " &
+                "KOSDATE = :KOSDATE, KOSTIME = :KOSTIME, TNMTNO = :TNMTNO, PGMID = :PGMID " &
+                "WHERE KAISYA = :KAISYA AND TENPO = :TENPO AND CD IN (SELECT B.JAN " & C_明細 & ")")
         End Function
 
         ''' <summary>Replaces the price-change movements (TRN item 9) of mintKIJUNBI by the slips applied for that day.</summary>
         Public Function Fnc売変移動TRN洗替(ByVal intTenpo_S As Integer, ByVal intTenpo_E As Integer) As Boolean
             Dim aryPara() As Object = {"KAISYA", mintKaisya, "KIJUNBI", mintKIJUNBI, "TENPO_S", intTenpo_S, "TENPO_E", intTenpo_E}
-            Dim trn As OracleTransaction = mcnnMate.BeginTransaction()
-            Try
-                fncExec(mcnnMate, "DELETE FROM TRN WHERE KAISYA = :KAISYA AND KBN = 9 AND DDATE = :KIJUNBI AND TENPO BETWEEN :TENPO_S AND :TENPO_E", aryPara)
-                fncExec(mcnnMate, "INSERT INTO TRN (KAISYA, TENPO, JAN, BUMON, DDATE, KBN, KOSU, DKEI, UKEI) " &
-                        "SELECT B.KAISYA, B.TENPO, B.JAN, IFNULL(S.BUMON, 0), :KIJUNBI, 9, 0, 0, SUM(B.BAIHENGAKU) FROM BHNZAIHYO B " &
-                        "LEFT JOIN SYOHN S ON S.KAISYA = B.KAISYA AND S.TENPO = B.TENPO AND S.CD = B.JAN " &
-                        "WHERE B.KAISYA = :KAISYA AND B.TEKIYO = 1 AND B.KIJUNBI = :KIJUNBI AND B.TENPO BETWEEN :TENPO_S AND :TENPO_E " &
-                        "GROUP BY B.KAISYA, B.TENPO, B.JAN, S.BUMON", aryPara)
-                trn.Commit()
-                Return True
-            Catch ex As Exception
-                Console.Error.WriteLine(ex.Message)
-                trn.Rollback()
-                Return False
-            End Try
+            Return fncExecAll(mcnnMate, aryPara,
+                "DELETE FROM TRN WHERE KAISYA = :KAISYA AND KBN = 9 AND DDATE = :KIJUNBI AND TENPO BETWEEN :TENPO_S AND :TENPO_E",
+                "INSERT INTO TRN (KAISYA, TENPO, JAN, BUMON, DDATE, KBN, KOSU, DKEI, UKEI) " &
+                "SELECT B.KAISYA, B.TENPO, B.JAN, IFNULL(S.BUMON, 0), :KIJUNBI, 9, 0, 0, SUM(B.BAIHENGAKU) FROM BHNZAIHYO B " &
+                "LEFT JOIN SYOHN S ON S.KAISYA = B.KAISYA AND S.TENPO = B.TENPO AND S.CD = B.JAN " &
+                "WHERE B.KAISYA = :KAISYA AND B.TEKIYO = 1 AND B.KIJUNBI = :KIJUNBI AND B.TENPO BETWEEN :TENPO_S AND :TENPO_E " &
+                "GROUP BY B.KAISYA, B.TENPO, B.JAN, S.BUMON")
         End Function
     End Class
 
