@@ -38,6 +38,18 @@ Public Class StockTests
     End Sub
 
     <Fact>
+    Public Sub PriceChange_ProductNotInMaster_StopsTheRunUncommitted()
+        Using h As New Harness
+            h.Exec("INSERT INTO SYOHN (KAISYA, TENPO, CD, UKIN) VALUES (1, 1, 1001, 100)")
+            h.Exec($"INSERT INTO BAIHN VALUES (1, 1, 5, 1001, {Today_}, 90, 99, 0, 0), (1, 1, 5, 4004, {Today_}, 90, 99, 0, 0)")
+            h.Run("2")
+            Assert.Equal("100", h.Value("SELECT UKIN FROM SYOHN"))
+            Assert.Equal("0", h.Value("SELECT COUNT(*) FROM LASTSIIRE"))
+            Assert.Contains("夜間処理 異常終了しました。", h.Log())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub NoPriceChange_LogsNothingToDo()
         Using h As New Harness
             h.Exec("INSERT INTO SYOHN (KAISYA, TENPO, CD, UKIN) VALUES (1, 1, 1001, 100)")
