@@ -112,7 +112,7 @@ Public Class Harness
     ''' <summary>Waits until a window with this name is on the display.</summary>
     Public Sub WaitWindow(ByVal strName As String)
         For i As Integer = 1 To 100
-            If Xdotool("search --name " & strName).Trim() <> "" Then Threading.Thread.Sleep(500) : Exit Sub
+            If Xdotool("search --onlyvisible --name " & strName).Trim() <> "" Then Threading.Thread.Sleep(500) : Exit Sub
             Threading.Thread.Sleep(200)
         Next
         Throw New TimeoutException(strName)
@@ -149,7 +149,7 @@ Public Class Harness
 
     ''' <summary>Clicks into a box of the range dialog (x, y from its header's program id), as a user takes the keyboard back.</summary>
     Public Sub ClickDialog(ByVal intX As Integer, ByVal intY As Integer)
-        Dim strWin As String = Xdotool("search --name H9707MK").Split(vbLf)(0).Trim()
+        Dim strWin As String = Xdotool("search --onlyvisible --name H9707MK").Split(vbLf)(0).Trim()
         Xdotool($"mousemove --window {strWin} {intX} {intY} click 1")
         Threading.Thread.Sleep(500)
     End Sub
