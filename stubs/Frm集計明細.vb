@@ -75,11 +75,14 @@ Namespace Frm集計明細
         ''' </summary>
         Private Function fnc集計() As Boolean
             Dim strTOT As String = ""
-            Dim lstKBN As New List(Of String)
+            Dim strKBN As String = ""
+            Dim lstPara As New List(Of Object) From {"DDATE_S", gPara基本(1).lngFrom, "DDATE_E", gPara基本(1).lngTo,
+                "TENPO_S", gPara基本(3).lngFrom, "TENPO_E", gPara基本(3).lngTo, "JAN_S", gPara基本(10).lngFrom, "JAN_E", gPara基本(10).lngTo}
             For k As Integer = 1 To 50
                 If Not gPara取得(k).blnGetFlag Then Continue For
-                strTOT &= " WHEN " & k & " THEN " & gPara取得(k).intTotal41
-                lstKBN.Add(CStr(k))
+                strTOT &= String.Format(" WHEN :K{0} THEN :W{0}", k)
+                strKBN &= String.Format(", :K{0}", k)
+                lstPara.AddRange({"K" & CStr(k), k, "W" & CStr(k), gPara取得(k).intTotal41})
             Next
             strTOT = If(strTOT = "", "0", "CASE T.KBN" & strTOT & " ELSE 0 END")
             Dim strSIR As String = If(gPara取得(14).blnGetFlag, "CASE T.KBN WHEN 14 THEN 1 ELSE 0 END", "0")
@@ -96,12 +99,11 @@ Namespace Frm集計明細
                 "SUM((" & strTOT & ") * T.KOSU) AS TOT1_KOSU, SUM((" & strTOT & ") * T.DKEI) AS TOT1_DKEI, SUM((" & strTOT & ") * T.UKEI) AS TOT1_UKEI, " &
                 "SUM((" & strSIR & ") * T.KOSU) AS SIR_KOSU, SUM((" & strSIR & ") * T.DKEI) AS SIR_DKEI, SUM((" & strSIR & ") * T.UKEI) AS SIR_UKEI, " &
                 "MAX(" & strExists & ") AS ExistsSyohn FROM TRN T " &
-                "WHERE T.KBN IN (" & String.Join(", ", lstKBN) & ") AND T.DDATE " & If(gPara基本(1).blnWhereFlag, "BETWEEN :DDATE_S AND :DDATE_E", "<= :DDATE_E") &
+                "WHERE T.KBN IN (" & Mid(strKBN, 3) & ") AND T.DDATE " & If(gPara基本(1).blnWhereFlag, "BETWEEN :DDATE_S AND :DDATE_E", "<= :DDATE_E") &
                 " AND T.TENPO BETWEEN :TENPO_S AND :TENPO_E AND T.JAN BETWEEN :JAN_S AND :JAN_E " &
                 "GROUP BY " & String.Join(", ", strGroup) & " ORDER BY " & String.Join(", ", strGroup)
             Try
-                gudtOutTable_1 = fncQuery(gcnnMate, strSQL, "DDATE_S", gPara基本(1).lngFrom, "DDATE_E", gPara基本(1).lngTo,
-                                          "TENPO_S", gPara基本(3).lngFrom, "TENPO_E", gPara基本(3).lngTo, "JAN_S", gPara基本(10).lngFrom, "JAN_E", gPara基本(10).lngTo)
+                gudtOutTable_1 = fncQuery(gcnnMate, strSQL, lstPara.ToArray())
                 Return True
             Catch ex As Exception
                 Console.Error.WriteLine(ex.Message)

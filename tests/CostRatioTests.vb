@@ -5,7 +5,8 @@ Public Class CostRatioTests
     Private Shared ReadOnly RunDate As Date = Today.AddDays(-1)
 
     Private Shared Sub Trn(ByVal h As Harness, ByVal intBumon As Integer, ByVal dtm As Date, ByVal intKbn As Integer, ByVal decDkei As Decimal, ByVal decUkei As Decimal)
-        h.Exec($"INSERT INTO TRN (KAISYA, TENPO, JAN, BUMON, DDATE, KBN, KOSU, DKEI, UKEI) VALUES (1, 1, {intBumon * 100}, {intBumon}, {Harness.Ymd(dtm)}, {intKbn}, 1, {decDkei}, {decUkei})")
+        h.Exec("INSERT INTO TRN (KAISYA, TENPO, JAN, BUMON, DDATE, KBN, KOSU, DKEI, UKEI) VALUES (1, 1, :BUMON * 100, :BUMON, :DDATE, :KBN, 1, :DKEI, :UKEI)",
+               "BUMON", intBumon, "DDATE", Harness.Ymd(dtm), "KBN", intKbn, "DKEI", decDkei, "UKEI", decUkei)
     End Sub
 
     Private Shared Function Ratios(ByVal h As Harness) As List(Of String)

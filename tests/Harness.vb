@@ -30,11 +30,15 @@ Public Class Harness
         Exec(File.ReadAllText(Path.Combine(Dir, "DB", "schema.sql")))
     End Sub
 
-    Public Function Exec(ByVal strSQL As String) As Integer
+    ''' <summary>Runs SQL; aryPara alternates a parameter name (without the colon) and its value.</summary>
+    Public Function Exec(ByVal strSQL As String, ByVal ParamArray aryPara() As Object) As Integer
         Using cnn As New SqliteConnection("Data Source=" & Path.Combine(Dir, "mate.db") & ";Pooling=False")
             cnn.Open()
             Using cmd As SqliteCommand = cnn.CreateCommand()
                 cmd.CommandText = strSQL
+                For i As Integer = 0 To aryPara.Length - 2 Step 2
+                    cmd.Parameters.AddWithValue(":" & CStr(aryPara(i)), aryPara(i + 1))
+                Next
                 Return cmd.ExecuteNonQuery()
             End Using
         End Using
@@ -80,7 +84,7 @@ Public Class Harness
     End Sub
 
     Public Sub SName(ByVal intSub As Integer, ByVal decValue1 As Decimal, Optional ByVal decValue2 As Decimal = 0)
-        Exec(String.Format("INSERT OR REPLACE INTO SNAME VALUES (1, 999, {0}, {1}, {2})", intSub, decValue1, decValue2))
+        Exec("INSERT OR REPLACE INTO SNAME VALUES (1, 999, :SUB, :VALUE1, :VALUE2)", "SUB", intSub, "VALUE1", decValue1, "VALUE2", decValue2)
     End Sub
 
     ''' <summary>Starts the program; mode "" is the interactive start.</summary>

@@ -8,7 +8,7 @@ Public Class InteractiveTests
     Public Sub F12_RunsTheBatchOnce_ThenF1Ends()
         Using h As New Harness
             h.Exec("INSERT INTO SYOHN (KAISYA, TENPO, CD, UKIN) VALUES (1, 1, 1001, 100)")
-            h.Exec($"INSERT INTO BAIHN VALUES (1, 1, 5, 1001, {Harness.Ymd(Today)}, 90, 99, 0, 0)")
+            h.Exec("INSERT INTO BAIHN VALUES (1, 1, 5, 1001, :TDATE, 90, 99, 0, 0)", "TDATE", Harness.Ymd(Today))
             h.Start("")
             h.WaitWindow("H9707MK")
             h.Keys("F12")

@@ -12,7 +12,8 @@ Public Class LastPurchaseTests
     End Sub
 
     Private Shared Sub Slip(ByVal h As Harness, ByVal lngJan As Long, ByVal intSiire As Integer, ByVal decDkin As Decimal, ByVal strDate As String)
-        h.Exec($"INSERT INTO LASTSIIRE (KAISYA, TENPO, JAN, LDATE, SIIRE, DKIN, DKINS, UKIN, UKINS) VALUES (1, 1, {lngJan}, {strDate}, {intSiire}, {decDkin}, {decDkin + 1}, 90, 91)")
+        h.Exec("INSERT INTO LASTSIIRE (KAISYA, TENPO, JAN, LDATE, SIIRE, DKIN, DKINS, UKIN, UKINS) VALUES (1, 1, :JAN, :LDATE, :SIIRE, :DKIN, :DKIN + 1, 90, 91)",
+               "JAN", lngJan, "LDATE", strDate, "SIIRE", intSiire, "DKIN", decDkin)
     End Sub
 
     Private Shared Function History(ByVal h As Harness) As List(Of String)

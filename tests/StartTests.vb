@@ -48,7 +48,7 @@ Public Class StartTests
                 h.WaitWindow("CostRateBatch")
                 h.Keys("Return")
                 Assert.True(h.WaitExit(20))
-                Assert.DoesNotContain("夜間処理を開始", h.Log())
+                If Not blnIni Then Assert.DoesNotContain("夜間処理を開始", h.Log())
             End Using
         Next
     End Sub

@@ -8,7 +8,7 @@ Public Class StockTests
     Public Sub PriceChange_SetsPricesQueuesAndWritesLastPurchase()
         Using h As New Harness
             h.Exec("INSERT INTO SYOHN (KAISYA, TENPO, CD, SIIRE, UKINS, UKIN, DKINS, DKIN) VALUES (1, 1, 1001, 10, 100, 110, 60, 66), (1, 1, 1002, 20, 200, 220, 120, 132)")
-            h.Exec($"INSERT INTO BAIHN VALUES (1, 1, 5, 1001, {Today_}, 90, 99, 50, 55), (1, 1, 5, 1002, {Today_}, 180, 198, 0, 0), (1, 1, 5, 1003, {Tomorrow_}, 1, 1, 1, 1)")
+            h.Exec("INSERT INTO BAIHN VALUES (1, 1, 5, 1001, :TODAY, 90, 99, 50, 55), (1, 1, 5, 1002, :TODAY, 180, 198, 0, 0), (1, 1, 5, 1003, :TOMORROW, 1, 1, 1, 1)", "TODAY", Today_, "TOMORROW", Tomorrow_)
             h.Run("2")
             Assert.Equal({"90", "99", "50", "55"}, h.Rows("SELECT UKINS FROM SYOHN WHERE CD = 1001 UNION ALL SELECT UKIN FROM SYOHN WHERE CD = 1001 UNION ALL SELECT DKINS FROM SYOHN WHERE CD = 1001 UNION ALL SELECT DKIN FROM SYOHN WHERE CD = 1001"))
             ' A zero cost in the reserved change leaves the cost of the master as it was.
@@ -25,8 +25,8 @@ Public Class StockTests
     Public Sub ModeDates_Mode1NextDay_Mode3ByClock()
         Using h As New Harness
             h.Exec("INSERT INTO SYOHN (KAISYA, TENPO, CD, UKIN) VALUES (1, 1, 1001, 100)")
-            h.Exec($"INSERT INTO BAIHN VALUES (1, 1, 5, 1001, {Today_}, 111, 111, 0, 0), (1, 1, 6, 1001, {Tomorrow_}, 222, 222, 0, 0)")
-            h.Exec($"INSERT INTO TRN (KAISYA, TENPO, JAN, DDATE, KBN, KOSU, DKEI, UKEI) VALUES (1, 1, 1001, {Tomorrow_}, 1, 4, 40, 80)")
+            h.Exec("INSERT INTO BAIHN VALUES (1, 1, 5, 1001, :TODAY, 111, 111, 0, 0), (1, 1, 6, 1001, :TOMORROW, 222, 222, 0, 0)", "TODAY", Today_, "TOMORROW", Tomorrow_)
+            h.Exec("INSERT INTO TRN (KAISYA, TENPO, JAN, DDATE, KBN, KOSU, DKEI, UKEI) VALUES (1, 1, 1001, :TOMORROW, 1, 4, 40, 80)", "TOMORROW", Tomorrow_)
             h.Run("1")
             Assert.Equal("222|4", h.Value("SELECT UKIN || '|' || ZKOSU FROM SYOHN"))
             Assert.Contains("対象日付 : " & Tomorrow_, h.Log())
@@ -41,7 +41,7 @@ Public Class StockTests
     Public Sub PriceChange_ProductNotInMaster_StopsTheRunUncommitted()
         Using h As New Harness
             h.Exec("INSERT INTO SYOHN (KAISYA, TENPO, CD, UKIN) VALUES (1, 1, 1001, 100)")
-            h.Exec($"INSERT INTO BAIHN VALUES (1, 1, 5, 1001, {Today_}, 90, 99, 0, 0), (1, 1, 5, 4004, {Today_}, 90, 99, 0, 0)")
+            h.Exec("INSERT INTO BAIHN VALUES (1, 1, 5, 1001, :TODAY, 90, 99, 0, 0), (1, 1, 5, 4004, :TODAY, 90, 99, 0, 0)", "TODAY", Today_)
             h.Run("2")
             Assert.Equal("100", h.Value("SELECT UKIN FROM SYOHN"))
             Assert.Equal("0", h.Value("SELECT COUNT(*) FROM LASTSIIRE"))
@@ -68,9 +68,10 @@ Public Class StockTests
             h.Exec("INSERT INTO SYOHN (KAISYA, TENPO, CD, ZKOSU, ZDKEI, ZUKEI) VALUES (1, 1, 1001, 99, 99, 99), (1, 1, 1005, 7, 70, 140)")
             h.Exec("INSERT INTO ZEROSYOHN (KAISYA, TENPO, CD, ZKOSU) VALUES (1, 1, 7777, 5)")
             h.Exec("INSERT INTO BSYOHN (KAISYA, TENPO, CD, ZKOSU, ZDKEI, ZUKEI) VALUES (1, 9, 9999, 4, 40, 80)")
-            h.Exec($"INSERT INTO TRN (KAISYA, TENPO, JAN, BUMON, DDATE, KBN, KOSU, DKEI, UKEI) VALUES " &
-                   $"(1, 1, 1001, 10, {Harness.Ymd(Today.AddDays(-3))}, 1, 5, 300, 500), (1, 1, 1001, 10, {Today_}, 11, 1, 60, 100), " &
-                   $"(1, 1, 1001, 10, {Today_}, 14, 50, 50, 50), (1, 1, 1001, 10, {Tomorrow_}, 1, 10, 10, 10), (1, 1, 2002, 20, {Today_}, 7, 3, 30, 50)")
+            h.Exec("INSERT INTO TRN (KAISYA, TENPO, JAN, BUMON, DDATE, KBN, KOSU, DKEI, UKEI) VALUES " &
+                   "(1, 1, 1001, 10, :BEFORE, 1, 5, 300, 500), (1, 1, 1001, 10, :TODAY, 11, 1, 60, 100), " &
+                   "(1, 1, 1001, 10, :TODAY, 14, 50, 50, 50), (1, 1, 1001, 10, :TOMORROW, 1, 10, 10, 10), (1, 1, 2002, 20, :TODAY, 7, 3, 30, 50)",
+                   "BEFORE", Harness.Ymd(Today.AddDays(-3)), "TODAY", Today_, "TOMORROW", Tomorrow_)
             h.Run("2")
             Assert.Equal({"1001|4|240|400", "1005|0|0|0"}, h.Rows("SELECT CD || '|' || ZKOSU || '|' || ZDKEI || '|' || ZUKEI FROM SYOHN ORDER BY CD"))
             Assert.Equal({"2002|3|30|50"}, h.Rows("SELECT CD || '|' || ZKOSU || '|' || ZDKEI || '|' || ZUKEI FROM ZEROSYOHN"))
@@ -84,8 +85,8 @@ Public Class StockTests
         Using h As New Harness
             h.SName(40, 1, 1)
             h.Exec("INSERT INTO SYOHN (KAISYA, TENPO, CD, ZKOSU) VALUES (1, 0, 1001, 99)")
-            h.Exec($"INSERT INTO TRN (KAISYA, TENPO, JAN, DDATE, KBN, KOSU, DKEI, UKEI) VALUES (1, 1, 1001, {Today_}, 1, 5, 50, 100), " &
-                   $"(1, 2, 1001, {Today_}, 1, 3, 30, 60), (1, 1, 3003, {Today_}, 1, 2, 20, 40)")
+            h.Exec("INSERT INTO TRN (KAISYA, TENPO, JAN, DDATE, KBN, KOSU, DKEI, UKEI) VALUES (1, 1, 1001, :TODAY, 1, 5, 50, 100), " &
+                   "(1, 2, 1001, :TODAY, 1, 3, 30, 60), (1, 1, 3003, :TODAY, 1, 2, 20, 40)", "TODAY", Today_)
             h.Run("2")
             ' The master holds the totals of every store at store 0; the per-store stock goes to ZEROSYOHN.
             Assert.Equal({"0|1001|8"}, h.Rows("SELECT TENPO || '|' || CD || '|' || ZKOSU FROM SYOHN"))

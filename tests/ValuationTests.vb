@@ -5,9 +5,9 @@ Public Class ValuationTests
 
     Private Shared Sub Seed(ByVal h As Harness)
         h.Exec("INSERT INTO SYOHN (KAISYA, TENPO, CD, BUMON, UKIN, ZKOSU) VALUES (1, 1, 1001, 5, 100, 10), (1, 2, 2001, 6, 200, 3)")
-        h.Exec($"INSERT INTO BHNZAIHYO (KAISYA, TENPO, DENP, JAN, STRDATE, UKIN) VALUES (1, 1, 11, 1001, {Today_}, 80), (1, 2, 22, 2001, {Today_}, 250), " &
-               $"(1, 1, 12, 1001, {Harness.Ymd(Today.AddDays(1))}, 1)")
-        h.Exec($"INSERT INTO TRN (KAISYA, TENPO, JAN, BUMON, DDATE, KBN, KOSU, DKEI, UKEI) VALUES (1, 1, 1001, 5, {Today_}, 1, 10, 500, 1000), (1, 1, 1001, 5, {Today_}, 9, 0, 0, -999)")
+        h.Exec("INSERT INTO BHNZAIHYO (KAISYA, TENPO, DENP, JAN, STRDATE, UKIN) VALUES (1, 1, 11, 1001, :TODAY, 80), (1, 2, 22, 2001, :TODAY, 250), " &
+               "(1, 1, 12, 1001, :TOMORROW, 1)", "TODAY", Today_, "TOMORROW", Harness.Ymd(Today.AddDays(1)))
+        h.Exec("INSERT INTO TRN (KAISYA, TENPO, JAN, BUMON, DDATE, KBN, KOSU, DKEI, UKEI) VALUES (1, 1, 1001, 5, :TODAY, 1, 10, 500, 1000), (1, 1, 1001, 5, :TODAY, 9, 0, 0, -999)", "TODAY", Today_)
     End Sub
 
     <Fact>
@@ -36,7 +36,7 @@ Public Class ValuationTests
         Using h As New Harness
             h.SName(146, 1)
             Seed(h)
-            h.Exec($"INSERT INTO BHNZAIHYO (KAISYA, TENPO, DENP, JAN, STRDATE, UKIN) VALUES (1, 3, 33, 3001, {Today_}, 10), (1, 3, 33, 1001, {Today_}, 10)")
+            h.Exec("INSERT INTO BHNZAIHYO (KAISYA, TENPO, DENP, JAN, STRDATE, UKIN) VALUES (1, 3, 33, 3001, :TODAY, 10), (1, 3, 33, 1001, :TODAY, 10)", "TODAY", Today_)
             h.Run("2")
             Assert.Equal({"11|1", "12|0", "22|1", "33|0", "33|0"}, h.Rows("SELECT DENP || '|' || TEKIYO FROM BHNZAIHYO ORDER BY DENP"))
             Assert.Contains("売価在庫評価_予約売価変更処理 異常終了,対象日付 : " & Today_ & ",店舗コード : 00000003,伝票番号 : 00000033", h.Log())
