@@ -240,13 +240,14 @@ Partial Public Class AutoRunBatchForm
                         .mblnchkNm6_Chk = True
                     ElseIf IsNumeric(gudtCommandData(1).mstrConnand) = False Then
                         .mblnchkNm6_Chk = True
+                    ElseIf Math.Abs(CDbl(gudtCommandData(1).mstrConnand)) > Integer.MaxValue Then
+                        .mblnchkNm6_Chk = True
                     ElseIf CInt(gudtCommandData(1).mstrConnand) = 0 Then
                         .mblnchkNm6_Chk = True
                     Else
                         ' Mapping: "1" to "6" pick the matching option, while "0", "abc", "-2" or
                         ' "9" all fall back to option 6. CInt rounds "2.5" to 2. A value outside
-                        ' Integer range such as "99999999999" passes IsNumeric, but CInt then
-                        ' throws OverflowException, which is not caught here.
+                        ' Integer range such as "99999999999" falls back to option 6 above.
                         Select Case CInt(gudtCommandData(1).mstrConnand)
                             Case 1
                                 .mblnchkNm1_Chk = True

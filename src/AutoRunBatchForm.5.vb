@@ -220,6 +220,8 @@ Partial Public Class AutoRunBatchForm
             ' Written only after a successful commit. The count is every gdtbMain row, including
             ' rows outside the store range.
             gobjCommDB.psbログ出力(gstrPGMID & ",在庫取得処理 ,開始取得店舗 : " & Format(gobjSyohn.mintTenpo_S, "00000") & ",終了取得店舗 : " & Format(gobjSyohn.mintTenpo_E, "00000") & ",取得日付 : " & strプリント日付 & ",担当者 : " & Format(CType(gFrmプリント範囲.CntHP.mcntHP_NAME(8), Long), "#0") & ",更新件数 : " & Format(gdtbMain.Rows.Count, "#######0"))
+        Else
+            mtrnOracle.Rollback()
         End If
         '*******************************************************
         'gdtbMain DataTableへの在庫更新処理 End
@@ -323,6 +325,8 @@ Partial Public Class AutoRunBatchForm
                     bln結果 = .FncSQL_write_Exec_No(strSQL)
                 End If
             End With
+            ' The first failing row stops the loop, so the caller commits nothing.
+            If bln結果 = False Then Exit For
         Next    'For lngLoopC = 0 To gdtbMain.Rows.Count - 1
         Return bln結果
     End Function

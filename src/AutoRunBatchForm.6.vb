@@ -152,6 +152,8 @@ Partial Public Class AutoRunBatchForm
                             "終了範囲日付 : " & Format(gobjLastSiire.mintLDate_E, "00000") & "," &
                             "担当者 : " & Format(CLng(gFrmプリント範囲.CntHP.mcntHP_NAME(8)), "#0") & "," &
                             "更新件数 : " & Format(intUpdCNT, "#######0"))
+            Else
+                trnOracle.Rollback()
             End If
 
         End With
@@ -317,7 +319,7 @@ Partial Public Class AutoRunBatchForm
         End With
 
         ' Commit only when every department was saved.
-        If Fnc部門原価率設定 Then trnOracle.Commit()
+        If Fnc部門原価率設定 Then trnOracle.Commit() Else trnOracle.Rollback()
 
     End Function
 

@@ -399,6 +399,8 @@ Partial Public Class AutoRunBatchForm
                 With gobjCommDB
                     .psbログ出力(gstrPGMID & ",予約売価変更処理処理 " & ",対象日付 : " & Format(mintGetDate, "00000000") & ",担当者 : " & Format(CLng(gFrmプリント範囲.CntHP.mcntHP_NAME(8)), "#0") & ",更新件数 : " & Format(mintYoyaku_Co, "#######0"))
                 End With
+            Else
+                Call trnOracle.Rollback()
             End If
         End If
 

@@ -39,14 +39,28 @@ Public Class StockTests
 
     <Fact>
     Public Sub PriceChange_ProductNotInMaster_StopsTheRunUncommitted()
-        Using h As New Harness
-            h.Exec("INSERT INTO SYOHN (KAISYA, TENPO, CD, UKIN) VALUES (1, 1, 1001, 100)")
-            h.Exec("INSERT INTO BAIHN VALUES (1, 1, 5, 1001, :TODAY, 90, 99, 0, 0), (1, 1, 5, 4004, :TODAY, 90, 99, 0, 0)", "TODAY", Today_)
-            h.Run("2")
-            Assert.Equal("100", h.Value("SELECT UKIN FROM SYOHN"))
-            Assert.Equal("0", h.Value("SELECT COUNT(*) FROM LASTSIIRE"))
-            Assert.Contains("夜間処理 異常終了しました。", h.Log())
-        End Using
+        For Each strMode As String In {"2", ""}
+            Using h As New Harness
+                h.Exec("INSERT INTO SYOHN (KAISYA, TENPO, CD, UKIN) VALUES (1, 1, 1001, 100)")
+                h.Exec("INSERT INTO BAIHN VALUES (1, 1, 5, 1001, :TODAY, 90, 99, 0, 0), (1, 1, 5, 4004, :TODAY, 90, 99, 0, 0)", "TODAY", Today_)
+                If strMode = "" Then
+                    ' Run from the dialog, the program stays open after the failure and leaves the database unlocked.
+                    h.Start("")
+                    h.WaitWindow("H9707MK")
+                    h.Keys("F12")
+                    h.WaitLog("夜間処理 異常終了しました。")
+                    h.Exec("UPDATE SYOHN SET BUMON = 1")
+                    h.ClickDialog(222, 79)
+                    h.Keys("F1")
+                    Assert.True(h.WaitExit(20))
+                Else
+                    h.Run(strMode)
+                End If
+                Assert.Equal("100", h.Value("SELECT UKIN FROM SYOHN"))
+                Assert.Equal("0", h.Value("SELECT COUNT(*) FROM LASTSIIRE"))
+                Assert.Contains("夜間処理 異常終了しました。", h.Log())
+            End Using
+        Next
     End Sub
 
     <Fact>
@@ -77,6 +91,24 @@ Public Class StockTests
             Assert.Equal({"2002|3|30|50"}, h.Rows("SELECT CD || '|' || ZKOSU || '|' || ZDKEI || '|' || ZUKEI FROM ZEROSYOHN"))
             Assert.Equal({"1|1001|4", "1|2002|3", "9|9999|0"}, h.Rows("SELECT TENPO || '|' || CD || '|' || ZKOSU FROM BSYOHN ORDER BY TENPO, CD"))
             Assert.Contains("在庫取得処理 ,開始取得店舗 : 00000,終了取得店舗 : 99999,取得日付 : " & Today.ToString("yyyy\/MM\/dd") & ",担当者 : 1,更新件数 : 2", h.Log())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FlashStockWriteFails_StepUncommitted_LaterStepsCommit()
+        Using h As New Harness
+            h.SName(40, 0, 1)
+            h.Exec("INSERT INTO SYOHN (KAISYA, TENPO, CD, SIIRE) VALUES (1, 1, 1001, 100), (1, 1, 2002, 100)")
+            h.Exec("INSERT INTO BSYOHN (KAISYA, TENPO, CD, ZKOSU) VALUES (1, 9, 9999, 4)")
+            h.Exec("INSERT INTO TRN (KAISYA, TENPO, JAN, DDATE, KBN, KOSU, DKEI, UKEI) VALUES (1, 1, 1001, :TODAY, 1, 5, 50, 100), (1, 1, 2002, :TODAY, 1, 3, 30, 60)", "TODAY", Today_)
+            h.Exec("INSERT INTO LASTSIIRE (KAISYA, TENPO, JAN, LDATE, SIIRE, DKIN, DKINS, UKIN, UKINS) VALUES (1, 1, 2002, :LDATE, 300, 60, 61, 90, 91)", "LDATE", Harness.Ymd(Today.AddDays(-1)))
+            ' The database rejects the flash stock of the first product; the second one is written.
+            h.Exec("CREATE TRIGGER REJECT BEFORE INSERT ON BSYOHN WHEN NEW.CD = 1001 BEGIN SELECT RAISE(ABORT, 'rejected'); END")
+            h.Run("2")
+            Assert.Equal({"9|9999|4"}, h.Rows("SELECT TENPO || '|' || CD || '|' || ZKOSU FROM BSYOHN"))
+            Assert.DoesNotContain("在庫取得処理 ,開始取得店舗", h.Log())
+            ' The failed step leaves no transaction open: the last purchase that follows is committed.
+            Assert.Equal("300", h.Value("SELECT SIIRE FROM SYOHN WHERE CD = 2002"))
         End Using
     End Sub
 
