@@ -2,7 +2,7 @@
 Public Class InteractiveTests
 
     ''' <summary>The store From box and the date box, relative to the header's program id.</summary>
-    Private Const StoreX As Integer = 222, StoreY As Integer = 79, DateX As Integer = 222, DateY As Integer = 157
+    Friend Const StoreX As Integer = 222, StoreY As Integer = 79, DateX As Integer = 222, DateY As Integer = 157
 
     <Fact>
     Public Sub F12_RunsTheBatchOnce_ThenF1Ends()

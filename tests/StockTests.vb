@@ -50,7 +50,7 @@ Public Class StockTests
                     h.Keys("F12")
                     h.WaitLog("夜間処理 異常終了しました。")
                     h.Exec("UPDATE SYOHN SET BUMON = 1")
-                    h.ClickDialog(222, 79)
+                    h.ClickDialog(InteractiveTests.StoreX, InteractiveTests.StoreY)
                     h.Keys("F1")
                     Assert.True(h.WaitExit(20))
                 Else
