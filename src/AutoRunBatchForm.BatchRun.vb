@@ -303,8 +303,7 @@ Partial Public Class AutoRunBatchForm    'クラス定義'
             '売上原価'
             .gPara取得(11).blnGetFlag = True
             .gPara取得(11).intTotal41 = -1
-            '年月日２'
-            .gPara取得(Date2FromIndex).blnGetFlag = True
+            .gPara取得(41).blnGetFlag = True
 
             .gPara明細(1).blnGetFlag = True
             .gPara明細(2).blnGetFlag = True

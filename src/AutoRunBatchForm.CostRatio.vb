@@ -3,15 +3,16 @@ Imports Oracle.DataAccess.Client
 Partial Public Class AutoRunBatchForm
     Inherits Form
 
+    'ラベル位置・テキストボックス（品番～年月日４）
     Private Const C_サイズF As Integer = 35
-    Private Const Date2FromIndex As Integer = 41
-    Private Const Date3FromIndex As Integer = 43
-    Private Const Date4FromIndex As Integer = 45
+    Private Const C_年月日２F As Integer = 41
+    Private Const C_年月日３F As Integer = 43
+    Private Const C_年月日４F As Integer = 45
     Private Const C_品番T As Integer = 32
     Private Const C_サイズT As Integer = 36
-    Private Const Date2ToIndex As Integer = 42
-    Private Const Date3ToIndex As Integer = 44
-    Private Const Date4ToIndex As Integer = 46
+    Private Const C_年月日２T As Integer = 42
+    Private Const C_年月日３T As Integer = 44
+    Private Const C_年月日４T As Integer = 46
 
     ''' <summary>
     ''' Copies the latest purchase data in gdtbLastSiire into the product master, returning False on
@@ -50,19 +51,19 @@ Partial Public Class AutoRunBatchForm
 
                     ' Marks which product fields the update SQL writes. The other fields are left
                     ' as they are.
-                    .mbln有効(C_品番T) = True
-                    .mbln有効(C_サイズF) = True
-                    .mbln有効(C_サイズT) = True
-                    .mbln有効(Date2FromIndex) = True
-                    .mbln有効(Date2ToIndex) = True
-                    .mbln有効(Date3FromIndex) = True
-                    .mbln有効(Date3ToIndex) = True
-                    .mbln有効(Date4FromIndex) = True
-                    .mbln有効(Date4ToIndex) = True
-                    .mbln有効(47) = True
-                    .mbln有効(48) = True
-                    .mbln有効(49) = True
-                    .mbln有効(50) = True
+                    .mbln有効(32) = True    'SIIRE
+                    .mbln有効(35) = True    'DKINS
+                    .mbln有効(36) = True    'DKIN
+                    .mbln有効(41) = True    'SIIRE1
+                    .mbln有効(42) = True    'DKIN1
+                    .mbln有効(43) = True    'DKINS1
+                    .mbln有効(44) = True    'UKIN1
+                    .mbln有効(45) = True    'UKINS1
+                    .mbln有効(46) = True    'SIIRE2
+                    .mbln有効(47) = True    'DKIN2
+                    .mbln有効(48) = True    'DKINS2
+                    .mbln有効(49) = True    'UKIN2
+                    .mbln有効(50) = True    'UKINS2
 
                     .mudtSYOHN(0).mintSIIRE = drowSET("SIIRE")
                     .mudtSYOHN(0).mdecDKIN = drowSET("DKIN")
@@ -356,9 +357,7 @@ Partial Public Class AutoRunBatchForm
             .gPara取得(10).blnGetFlag = True
             .gPara取得(10).intTotal41 = 1
 
-            ' This shares the constant with the product field flags, so changing Date2FromIndex
-            ' also changes which item is requested here.
-            .gPara取得(Date2FromIndex).blnGetFlag = True
+            .gPara取得(41).blnGetFlag = True
 
             .gPara明細(1).blnGetFlag = True
             .gPara明細(2).blnGetFlag = True

@@ -7,10 +7,7 @@ Partial Public Class AutoRunBatchForm
 
                                               'メンバー変数
 
-    ''' <summary>
-    ''' These constants are field positions 24 to 30 in the split definition strings. Header, check
-    ''' box and radio definitions all rely on them, so changing a value moves which field is read.
-    ''' </summary>
+    'ラベル位置・テキストボックス（クラス～レジ）
     Private Const C_委託F As Integer = 25
     Private Const C_レポートF As Integer = 27
     Private Const C_レジF As Integer = 29
@@ -220,9 +217,8 @@ Partial Public Class AutoRunBatchForm
     Private Sub sub帳票ヘッダー項目定義変換処理(ByVal strData() As String, ByVal intI As Integer)
 
         ' Each report header line must split into at least 31 fields, indices 0 to 30. Field 0 is
-        ' not read, and field N goes to mstrHeaderNmN. Fields 24 to 30 are reached through the C_
-        ' constants, so HeaderNm24 takes field 24 and HeaderNm30 takes field 30. A shorter line
-        ' throws IndexOutOfRangeException.
+        ' not read, and field N goes to mstrHeaderNmN. A shorter line throws
+        ' IndexOutOfRangeException.
         With gudt帳票ヘッダー項目Data(intI)
             .mstrHeaderNm1 = strData(1)
             .mstrHeaderNm2 = strData(2)
@@ -247,13 +243,13 @@ Partial Public Class AutoRunBatchForm
             .mstrHeaderNm21 = strData(21)
             .mstrHeaderNm22 = strData(22)
             .mstrHeaderNm23 = strData(23)
-            .mstrHeaderNm24 = strData(C_クラスT)
-            .mstrHeaderNm25 = strData(C_委託F)
-            .mstrHeaderNm26 = strData(C_委託T)
-            .mstrHeaderNm27 = strData(C_レポートF)
-            .mstrHeaderNm28 = strData(C_レポートT)
-            .mstrHeaderNm29 = strData(C_レジF)
-            .mstrHeaderNm30 = strData(C_レジT)
+            .mstrHeaderNm24 = strData(24)
+            .mstrHeaderNm25 = strData(25)
+            .mstrHeaderNm26 = strData(26)
+            .mstrHeaderNm27 = strData(27)
+            .mstrHeaderNm28 = strData(28)
+            .mstrHeaderNm29 = strData(29)
+            .mstrHeaderNm30 = strData(30)
         End With
 
     End Sub
@@ -303,14 +299,14 @@ Partial Public Class AutoRunBatchForm
             .mstrchkNm4 = strData(22)
 
             .mblnchkNm5Flag = CBool(strData(23))
-            .mintchkNm5_X = strData(C_クラスT)
-            .mintchkNm5_Y = strData(C_委託F)
-            .mstrchkNm5 = strData(C_委託T)
+            .mintchkNm5_X = strData(24)
+            .mintchkNm5_Y = strData(25)
+            .mstrchkNm5 = strData(26)
 
-            .mblnchkNm6Flag = CBool(strData(C_レポートF))
-            .mintchkNm6_X = strData(C_レポートT)
-            .mintchkNm6_Y = strData(C_レジF)
-            .mstrchkNm6 = strData(C_レジT)
+            .mblnchkNm6Flag = CBool(strData(27))
+            .mintchkNm6_X = strData(28)
+            .mintchkNm6_Y = strData(29)
+            .mstrchkNm6 = strData(30)
 
 
             ' A flag of 2 also marks the box as checked. Each box is tested on its own, so several
@@ -335,7 +331,7 @@ Partial Public Class AutoRunBatchForm
                 .mblnchkNm5_Chk = True
             End If
 
-            If CInt(strData(C_レポートF)) = 2 Then
+            If CInt(strData(27)) = 2 Then
                 .mblnchkNm6_Chk = True
             End If
 
@@ -382,14 +378,14 @@ Partial Public Class AutoRunBatchForm
             .mstrchkNm4 = strData(22)
 
             .mblnchkNm5Flag = CBool(strData(23))
-            .mintchkNm5_X = strData(C_クラスT)
-            .mintchkNm5_Y = strData(C_委託F)
-            .mstrchkNm5 = strData(C_委託T)
+            .mintchkNm5_X = strData(24)
+            .mintchkNm5_Y = strData(25)
+            .mstrchkNm5 = strData(26)
 
-            .mblnchkNm6Flag = CBool(strData(C_レポートF))
-            .mintchkNm6_X = strData(C_レポートT)
-            .mintchkNm6_Y = strData(C_レジF)
-            .mstrchkNm6 = strData(C_レジT)
+            .mblnchkNm6Flag = CBool(strData(27))
+            .mintchkNm6_X = strData(28)
+            .mintchkNm6_Y = strData(29)
+            .mstrchkNm6 = strData(30)
 
             ' The ElseIf chain checks only the first option whose flag is 2. With flags 1, 2, 2
             ' for options 1 to 3, only option 2 starts selected.
@@ -403,7 +399,7 @@ Partial Public Class AutoRunBatchForm
                 .mblnchkNm4_Chk = True
             ElseIf CInt(strData(23)) = 2 Then
                 .mblnchkNm5_Chk = True
-            ElseIf CInt(strData(C_レポートF)) = 2 Then
+            ElseIf CInt(strData(27)) = 2 Then
                 .mblnchkNm6_Chk = True
             End If
 

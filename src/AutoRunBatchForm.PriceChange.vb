@@ -5,6 +5,7 @@ Partial Public Class AutoRunBatchForm
 
     '予約売価変更処理
 
+    'ラベル位置・テキストボックス（カラー）
     Private Const C_カラーF As Integer = 33
     Private Const C_カラーT As Integer = 34
 
@@ -354,24 +355,22 @@ Partial Public Class AutoRunBatchForm
                     .mudtSYOHN(0).mintTNMTNO = gintIni端末
                     .mudtSYOHN(0).mstrPGMID = gstrPGMID
 
-                    ' These constants are indices into mbln有効, and they must stay within the 0 to
-                    ' 80 range cleared above.
-                    .mbln有効(C_カラーF) = True
-                    .mbln有効(C_カラーT) = True
+                    .mbln有効(33) = True    'UKINS
+                    .mbln有効(34) = True    'UKIN
                     .mudtSYOHN(0).mdecUKINS = dROW("UKINS")
                     .mudtSYOHN(0).mdecUKIN = dROW("UKIN")
                     ' A zero cost counts as no change here. Only nonzero DKINS and DKIN turn on
                     ' their flags and set their values, while UKINS and UKIN are always flagged.
                     If dROW("DKINS") = 0 Then
-                        .mbln有効(C_サイズF) = False
+                        .mbln有効(35) = False
                     Else
-                        .mbln有効(C_サイズF) = True
+                        .mbln有効(35) = True
                         .mudtSYOHN(0).mdecDKINS = dROW("DKINS")
                     End If
                     If dROW("DKIN") = 0 Then
-                        .mbln有効(C_サイズT) = False
+                        .mbln有効(36) = False
                     Else
-                        .mbln有効(C_サイズT) = True
+                        .mbln有効(36) = True
                         .mudtSYOHN(0).mdecDKIN = dROW("DKIN")
                     End If
 

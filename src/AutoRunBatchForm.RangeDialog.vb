@@ -181,7 +181,7 @@ Partial Public Class AutoRunBatchForm
 
             ' Copies footer flags 1 to 24 into Fkey, so both arrays need index 24. Slot 0 is not
             ' copied.
-            For intCnt = 1 To C_クラスT
+            For intCnt = 1 To 24
                 .Fkey(intCnt) = .CntFP.mcntFPintF_FUNC(intCnt)
             Next
 
@@ -195,7 +195,7 @@ Partial Public Class AutoRunBatchForm
             .CntHP.mcntHP_NAME(8) = Format(glngIni担当者, "00000")
             .CntHP.mcntHP_Disp()
 
-            ' These lines run after the loop below copied the footer flags, so they override it.
+            ' These lines run after the loop above copied the footer flags, so they override it.
             ' Keys 13 and 17 end up enabled even though the footer marked them False.
             .Fkey(1) = True
             .Fkey(3) = True
