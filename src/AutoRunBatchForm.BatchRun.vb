@@ -12,7 +12,7 @@ Partial Public Class AutoRunBatchForm    'クラス定義'
     ''' </summary>
     Private Sub gFrmプリント範囲_Out(ByVal e As Integer)
 
-        Dim FrmWork集計 As FrmH9707MK_設定
+        Dim FrmWork設定 As FrmH9707MK_設定
 
         With gFrmプリント範囲
 
@@ -30,11 +30,11 @@ Partial Public Class AutoRunBatchForm    'クラス定義'
 
                 Case 17
 
-                    FrmWork集計 = New FrmH9707MK_設定
+                    FrmWork設定 = New FrmH9707MK_設定
                     ' ShowDialog blocks here until the settings form closes, so the panel is
                     ' redrawn only afterwards.
-                    FrmWork集計.ShowDialog()
-                    FrmWork集計 = Nothing
+                    FrmWork設定.ShowDialog()
+                    FrmWork設定 = Nothing
                     .CntFP.cntsubFP_Disp(1)
 
                 Case 1
@@ -80,94 +80,94 @@ Partial Public Class AutoRunBatchForm    'クラス定義'
     ''' </summary>
     Private Sub Sub処理実行()
 
-        Dim blnBln As Boolean = True
+        Dim bln結果 As Boolean = True
 
         gobjCommDB.psbログ出力(gstrPGMID & ",夜間処理を開始しました。, 実行モードは " & Format(mintAutoMode, "0"))
 
         '■【予約売価変更処理】
-        If blnBln = True Then
+        If bln結果 = True Then
             If gintH9705MK_Auto_Go <> C_OFF Then
-                blnBln = Fnc予約売価変更処理2()
+                bln結果 = Fnc予約売価変更処理2()
             End If
         End If
 
         '■【予約売価変更処理】
-        If blnBln = True Then
+        If bln結果 = True Then
             ' This step has no switch and runs on every pass.
-            blnBln = Fnc予約売価変更処理()
+            bln結果 = Fnc予約売価変更処理()
         End If
 
         '■【予約売価変更_売価評価処理】
-        If blnBln = True Then
-            blnBln = Fnc予約売価変更_売価在庫評価処理()
+        If bln結果 = True Then
+            bln結果 = Fnc予約売価変更_売価在庫評価処理()
         End If
 
         '■【予約売価変更Ｋ処理】
-        If blnBln = True Then
+        If bln結果 = True Then
             If gintMULTI_TAX <> C_OFF Then
-                blnBln = RunReservedPriceChangeK()
+                bln結果 = RunReservedPriceChangeK()
             End If
         End If
 
         '■【現在在庫取得処理】
-        If blnBln = True Then
+        If bln結果 = True Then
             ' This is a Sub with no result, so nothing it does can stop the later steps.
             sub在庫取得_実行処理()
         End If
 
         '■【最終仕入処理】'
-        If blnBln = True Then
+        If bln結果 = True Then
             If gintINI最終仕入Ref <> 0 Then
-                blnBln = Fnc最終仕入処理()
+                bln結果 = Fnc最終仕入処理()
             End If
         End If
 
         '■【売価差額在庫データ作成処理】'
-        If blnBln = True Then
+        If bln結果 = True Then
             If gintH9706MK_Auto_Go <> C_OFF Then
-                blnBln = Fnc売価差額在庫データ作成処理() '単月で算出'
+                bln結果 = Fnc売価差額在庫データ作成処理() '単月で算出'
             End If
         End If
 
         '■【部門原価率処理】'部門別最終仕入先Mの割合を更新'
-        If blnBln = True Then
+        If bln結果 = True Then
             If gintINI部門原価率 <> C_OFF Then
-                blnBln = Fnc部門原価率_Main()
+                bln結果 = Fnc部門原価率_Main()
             End If
         End If
 
         '■【品番割引処理】'
-        If blnBln = True Then
+        If bln結果 = True Then
             If gintHinWari_Go <> C_OFF Then
-                blnBln = Fnc品番割引処理()
+                bln結果 = Fnc品番割引処理()
             End If
         End If
 
         '■【移動平均原価処理】'
-        If blnBln = True Then
+        If bln結果 = True Then
             If gintIdoHeikinDkin_Get <> C_OFF Then
-                blnBln = Fnc移動平均原価処理()
+                bln結果 = Fnc移動平均原価処理()
             End If
         End If
 
         '■【売掛残高速報処理】'
-        If blnBln = True Then
+        If bln結果 = True Then
             If gintUriZan_Up <> C_OFF Then
-                blnBln = Fnc売掛残高速報処理()
+                bln結果 = Fnc売掛残高速報処理()
             End If
         End If
 
         '■【委託売り仕入処理】'
-        If blnBln = True Then
+        If bln結果 = True Then
             If gintItakUrToSi_Go <> C_OFF Then
-                blnBln = Fnc委託売上仕入処理()
+                bln結果 = Fnc委託売上仕入処理()
             End If
         End If
 
         '■【レシート画像配信実行処理】'
-        If blnBln = True Then
+        If bln結果 = True Then
             If gintH9704MK_Auto_Go <> C_OFF Then
-                blnBln = Fncレシート画像配信実行処理()
+                bln結果 = Fncレシート画像配信実行処理()
             End If
         End If
 
@@ -175,7 +175,7 @@ Partial Public Class AutoRunBatchForm    'クラス定義'
         gFrmプリント範囲.CntHP.mcntHP_NAME(0) = gHeaderTitle
         gFrmプリント範囲.CntHP.mcntHP_Disp()
 
-        If blnBln = True Then
+        If bln結果 = True Then
 
             gFrmプリント範囲.CntFP.mcntFPstrMsg = "夜間処理 正常終了しました。"
             gFrmプリント範囲.CntFP.cntsubFP_Disp(5)

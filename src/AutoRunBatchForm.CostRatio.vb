@@ -166,14 +166,13 @@ Partial Public Class AutoRunBatchForm
 
     End Function
     Private Function Fnc移動平均原価処理() As Boolean
-        Dim Stimer As New DateTime
+        Dim dtRunDate As DateTime
         Dim intDATE As Integer
-        Dim dtNOW As DateTime
         ' The result stays True whatever happens in the dialog.
         Fnc移動平均原価処理 = True
 
         ' CDate throws if the entered text is not a date.
-        Stimer = CDate(gFrmプリント範囲.txt日付From.Text)
+        dtRunDate = CDate(gFrmプリント範囲.txt日付From.Text)
 
         ' A mode matched by no case leaves intDATE at 0.
         Select Case mintAutoMode
@@ -182,14 +181,13 @@ Partial Public Class AutoRunBatchForm
                 intDATE = Replace(gFrmプリント範囲.txt日付From.Text, "/", "")
             Case AutoMode._06時実行
                 ' 6 o'clock mode aggregates the day before the entered date.
-                Stimer = Stimer.AddDays(-1)
-                intDATE = Format(Stimer, "yyyyMMdd")      '集計日付
+                dtRunDate = dtRunDate.AddDays(-1)
+                intDATE = Format(dtRunDate, "yyyyMMdd")      '集計日付
             Case AutoMode._18時実行
                 ' 18 o'clock mode ignores the entered date and follows the clock. Before noon it
                 ' aggregates yesterday, and from noon it aggregates today.
                 If CInt(Format(Now, "HHmm")) < 1200 Then
-                    dtNOW = Now
-                    intDATE = Format(dtNOW.AddDays(-1), "yyyyMMdd")
+                    intDATE = Format(Now.AddDays(-1), "yyyyMMdd")
                 Else
                     intDATE = Format(Now, "yyyyMMdd")      '集計日付
                 End If

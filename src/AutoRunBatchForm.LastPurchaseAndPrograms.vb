@@ -296,7 +296,6 @@ Partial Public Class AutoRunBatchForm
         ' This conversion runs in every mode, so the date box must hold a valid date even in mode
         ' 3.
         Dim dtLastDate As Date = CType(gFrmプリント範囲.txt日付From.Text, Date)
-        Dim intAdd_Date As Integer = 0
 
         '2013/04/18 オートモード追加 ------------ STRAT ---
         Dim intGetDate As Integer
@@ -348,7 +347,6 @@ Partial Public Class AutoRunBatchForm
         Dim blnRtn As Boolean = True
 
         Dim dtLastDate As Date = CType(gFrmプリント範囲.txt日付From.Text, Date)
-        Dim intAdd_Date As Integer = 0
 
         '2013/04/18 オートモード追加 ------------ STRAT ---
         Dim intGetDate As Integer
@@ -394,7 +392,6 @@ Partial Public Class AutoRunBatchForm
         Dim blnRtn As Boolean = True
 
         Dim dtLastDate As Date = CType(gFrmプリント範囲.txt日付From.Text, Date)
-        Dim intAdd_Date As Integer = 0
 
         '2013/04/18 オートモード追加 ------------ STRAT ---
         Dim intGetDate As Integer
@@ -469,7 +466,6 @@ Partial Public Class AutoRunBatchForm
         Dim blnRtn As Boolean = True
 
         Dim dtLastDate As Date = CType(gFrmプリント範囲.txt日付From.Text, Date)
-        Dim intAdd_Date As Integer = 0
 
         '2013/04/18 オートモード追加 ------------ STRAT ---
         Dim intGetDate As Integer

@@ -73,25 +73,25 @@ Partial Public Class AutoRunBatchForm
     Private Sub subdtbBAIHN_Set()
         Dim ColsPk(2) As DataColumn
 
-        SalesDataTable.Clear()
-        ColsPk(0) = SalesDataTable.Columns.Add("TENPO", GetType(Integer))
-        ColsPk(1) = SalesDataTable.Columns.Add("CD", GetType(Integer))
-        ColsPk(2) = SalesDataTable.Columns.Add("JAN", GetType(Long))
+        mdtbBAIHN.Clear()
+        ColsPk(0) = mdtbBAIHN.Columns.Add("TENPO", GetType(Integer))
+        ColsPk(1) = mdtbBAIHN.Columns.Add("CD", GetType(Integer))
+        ColsPk(2) = mdtbBAIHN.Columns.Add("JAN", GetType(Long))
         ' One row per store, CD and JAN; a duplicate of the three raises a constraint error.
-        SalesDataTable.PrimaryKey = ColsPk
-        SalesDataTable.Columns("TENPO").DefaultValue = 0
-        SalesDataTable.Columns("CD").DefaultValue = 0
-        SalesDataTable.Columns("JAN").DefaultValue = 0
+        mdtbBAIHN.PrimaryKey = ColsPk
+        mdtbBAIHN.Columns("TENPO").DefaultValue = 0
+        mdtbBAIHN.Columns("CD").DefaultValue = 0
+        mdtbBAIHN.Columns("JAN").DefaultValue = 0
 
-        SalesDataTable.Columns.Add("UKINS", GetType(Decimal))
-        SalesDataTable.Columns.Add("UKIN", GetType(Decimal))
-        SalesDataTable.Columns.Add("DKINS", GetType(Decimal))
-        SalesDataTable.Columns.Add("DKIN", GetType(Decimal))
+        mdtbBAIHN.Columns.Add("UKINS", GetType(Decimal))
+        mdtbBAIHN.Columns.Add("UKIN", GetType(Decimal))
+        mdtbBAIHN.Columns.Add("DKINS", GetType(Decimal))
+        mdtbBAIHN.Columns.Add("DKIN", GetType(Decimal))
 
-        SalesDataTable.Columns("UKINS").DefaultValue = 0
-        SalesDataTable.Columns("UKIN").DefaultValue = 0
-        SalesDataTable.Columns("DKINS").DefaultValue = 0
-        SalesDataTable.Columns("DKIN").DefaultValue = 0
+        mdtbBAIHN.Columns("UKINS").DefaultValue = 0
+        mdtbBAIHN.Columns("UKIN").DefaultValue = 0
+        mdtbBAIHN.Columns("DKINS").DefaultValue = 0
+        mdtbBAIHN.Columns("DKIN").DefaultValue = 0
 
     End Sub
 #End Region
@@ -272,8 +272,8 @@ Partial Public Class AutoRunBatchForm
     Private Function Fnc予約売価変更処理() As Boolean
         Fnc予約売価変更処理 = True
 
-        Dim intSTKDATE As Date
-        Dim intNow As Date
+        Dim dtmSTKDATE As Date
+        Dim dtmNow As Date
         Dim dwkdate As Date
 
         Dim lngCnt As Integer
@@ -283,7 +283,7 @@ Partial Public Class AutoRunBatchForm
 
         ' Converting the text to Date throws if the field holds no valid date. This happens in
         ' every mode, mode 3 included, even though mode 3 never uses the value.
-        intSTKDATE = gFrmプリント範囲.txt日付From.Text
+        dtmSTKDATE = gFrmプリント範囲.txt日付From.Text
 
         With gFrmプリント範囲
             .CntHP.mcntHP_NAME(0) = "予約売価変更処理"
@@ -300,27 +300,27 @@ Partial Public Class AutoRunBatchForm
             Case 0, 2
                 mintGetDate = Replace(gFrmプリント範囲.txt日付From.Text, "/", "")
             Case 1
-                dwkdate = intSTKDATE.AddDays(1)
+                dwkdate = dtmSTKDATE.AddDays(1)
                 mintGetDate = Format(dwkdate, "yyyyMMdd")
             Case 3
-                intNow = Now
+                dtmNow = Now
                 ' The HHmm text is compared as a number, so 1159 stays on today and 1200 or later
                 ' moves to the next day. The batch date therefore rolls forward at noon, not at
                 ' midnight.
-                If Format(intNow, "HHmm") < 1200 Then
+                If Format(dtmNow, "HHmm") < 1200 Then
                     '00:00～11:59まで
-                    mintGetDate = Format(intNow, "yyyyMMdd")
+                    mintGetDate = Format(dtmNow, "yyyyMMdd")
                 Else
                     '12:00～23:59まで
-                    mintGetDate = Format(intNow.AddDays(1), "yyyyMMdd")
+                    mintGetDate = Format(dtmNow.AddDays(1), "yyyyMMdd")
                 End If
         End Select
 
-        SalesDataTable.Clear()
+        mdtbBAIHN.Clear()
         Call Sub予約売価所得()
 
         ' The row count decides the path below. Zero means log only, with no database update.
-        mintYoyaku_Co = SalesDataTable.Rows.Count
+        mintYoyaku_Co = mdtbBAIHN.Rows.Count
 
         ' When nothing is scheduled, no transaction is opened and the function returns True after
         ' logging.
@@ -346,7 +346,7 @@ Partial Public Class AutoRunBatchForm
                 Next
 
                 For lngCnt = 0 To mintYoyaku_Co - 1
-                    dROW = SalesDataTable.Rows(lngCnt)
+                    dROW = mdtbBAIHN.Rows(lngCnt)
 
                     .sub商品_Clear_All()
                     .mudtSYOHN(0).mintKAISYA = gintIni会社
@@ -415,7 +415,7 @@ Partial Public Class AutoRunBatchForm
         With gobjBaihn
             .mintKaisya = gintIni会社
 
-            Call .Fnc売変適用取得(SalesDataTable, 0, 99999, mintGetDate, 0, 999)
+            Call .Fnc売変適用取得(mdtbBAIHN, 0, 99999, mintGetDate, 0, 999)
         End With
     End Sub
 #End Region
@@ -477,14 +477,14 @@ Partial Public Class AutoRunBatchForm
     Private Function Fnc予約売価変更_売価在庫評価処理() As Boolean
         Fnc予約売価変更_売価在庫評価処理 = True
 
-        Dim intSTKDATE As Date
-        Dim intNow As Date
+        Dim dtmSTKDATE As Date
+        Dim dtmNow As Date
         Dim dwkdate As Date
 
         Dim dROW As DataRow
         Dim intCnt As Integer
 
-        intSTKDATE = gFrmプリント範囲.txt日付From.Text
+        dtmSTKDATE = gFrmプリント範囲.txt日付From.Text
 
         '売価在庫評価処理
         If fncBAIHEN_ZAIHYO_CHECK() = False Then Exit Function
@@ -502,23 +502,23 @@ Partial Public Class AutoRunBatchForm
             Case 0, 2
                 mintBHNZAIHYO_GetDate = Replace(gFrmプリント範囲.txt日付From.Text, "/", "")
             Case 1
-                dwkdate = intSTKDATE.AddDays(1)
+                dwkdate = dtmSTKDATE.AddDays(1)
                 mintBHNZAIHYO_GetDate = Format(dwkdate, "yyyyMMdd")
             Case 3
-                intNow = Now
-                If Format(intNow, "HHmm") < 1200 Then
+                dtmNow = Now
+                If Format(dtmNow, "HHmm") < 1200 Then
                     '00:00～11:59まで
-                    mintBHNZAIHYO_GetDate = Format(intNow, "yyyyMMdd")
+                    mintBHNZAIHYO_GetDate = Format(dtmNow, "yyyyMMdd")
                 Else
                     '12:00～23:59まで
-                    mintBHNZAIHYO_GetDate = Format(intNow.AddDays(1), "yyyyMMdd")
+                    mintBHNZAIHYO_GetDate = Format(dtmNow.AddDays(1), "yyyyMMdd")
                 End If
         End Select
 
-        StockBalanceTable.Clear()
+        mdtbBHNZAIHYO.Clear()
         Call SubBHNZAIHYO_予約売価所得()
 
-        mintBHNZAIHYO_Yoyaku_Co = StockBalanceTable.Rows.Count
+        mintBHNZAIHYO_Yoyaku_Co = mdtbBHNZAIHYO.Rows.Count
 
         If mintBHNZAIHYO_Yoyaku_Co = 0 Then
             With gobjCommDB
@@ -529,7 +529,7 @@ Partial Public Class AutoRunBatchForm
                 ' Each row is one store and slip number, processed for the same date. The loop
                 ' stops at the first failure and logs that slip.
                 For intCnt = 0 To mintBHNZAIHYO_Yoyaku_Co - 1
-                    dROW = StockBalanceTable.Rows(intCnt)
+                    dROW = mdtbBHNZAIHYO.Rows(intCnt)
 
                     .mblnAutoRun = True
                     .mintKIJUNBI = mintBHNZAIHYO_GetDate
@@ -603,7 +603,7 @@ Partial Public Class AutoRunBatchForm
         With gobjBHNZAIHYO
             .mintKaisya = gintIni会社
 
-            Call .Fnc売変適用取得(StockBalanceTable, 0, 99999, mintBHNZAIHYO_GetDate)
+            Call .Fnc売変適用取得(mdtbBHNZAIHYO, 0, 99999, mintBHNZAIHYO_GetDate)
         End With
     End Sub
 #End Region

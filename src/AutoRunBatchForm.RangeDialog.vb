@@ -23,8 +23,8 @@ Partial Public Class AutoRunBatchForm
     Dim mdecRec_Cnt As Decimal = 0
     Dim mdecRec_Cnt_M As Decimal = 0
     Dim mdecRec_Cnt_T As Decimal = 0
-    Dim SalesDataTable As New DataTable
-    Dim StockBalanceTable As New DataTable
+    Dim mdtbBAIHN As New DataTable
+    Dim mdtbBHNZAIHYO As New DataTable
 
 
     Private Sub FrmH9707MK_Shown(ByVal sender As System.Object, ByVal e As System.EventArgs) _
@@ -284,12 +284,10 @@ Partial Public Class AutoRunBatchForm
 
     Private Sub subXml_画面定義_Read()
 
-        Dim objcls As clsCommDB.mclsCommDB = gobjCommDB
-
         'XML画面定義書Fileのセット（Server)
-        If objcls.gintSYS_TYPE = 1 Then
+        If gobjCommDB.gintSYS_TYPE = 1 Then
             'Server
-            mstrXml画面定義_File = objcls.mstrSYSTEM_DIR & mstr画面定義_File
+            mstrXml画面定義_File = gobjCommDB.mstrSYSTEM_DIR & mstr画面定義_File
             ' On a server, the system directory copy is preferred. If it is missing, the
             ' application path is used, and that is also where a default file is written when
             ' neither exists.
@@ -300,9 +298,6 @@ Partial Public Class AutoRunBatchForm
             'Server以外
             mstrXml画面定義_File = gstrAPL_PATH & mstr画面定義_File
         End If
-
-        ' Only clears this local reference to gobjCommDB.
-        objcls = Nothing
 
         'XML画面定義書Fileの存在チェック
         If System.IO.File.Exists(mstrXml画面定義_File) Then
@@ -324,12 +319,10 @@ Partial Public Class AutoRunBatchForm
                 subXml_to_項目Data()
 
             Catch ex As Exception
-                Dim objMsg As clsCommDB.mclsCommDB = ModH9707MK_Main.gobjCommDB
                 ' The message is shown only when FncGET_MSG returns True.
-                If objMsg.FncGET_MSG(90, 90) Then
-                    MsgBox(objMsg.mstrMsg_1)
+                If gobjCommDB.FncGET_MSG(90, 90) Then
+                    MsgBox(gobjCommDB.mstrMsg_1)
                 End If
-                objMsg = Nothing
 
                 'ファイルを閉じる
                 sr.Close()
