@@ -17,7 +17,7 @@ Partial Public Class AutoRunBatchForm    'クラス定義'
         With gFrmプリント範囲
 
             .CntFP.mcntFPintPbar(1) = 0
-            .CntFP.cntsubFP_Disp(6)
+            .CntFP.cntsubFP_Disp(C_プログレスバー)
             .CntFP.mcntFPstrMsg = ""
             .CntFP.cntsubFP_Disp(5)
             '初期化】
@@ -28,7 +28,7 @@ Partial Public Class AutoRunBatchForm    'クラス定義'
 
             Select Case e
 
-                Case 17
+                Case C_F設定
 
                     FrmWork設定 = New FrmH9707MK_設定
                     ' ShowDialog blocks here until the settings form closes, so the panel is
@@ -37,13 +37,13 @@ Partial Public Class AutoRunBatchForm    'クラス定義'
                     FrmWork設定 = Nothing
                     .CntFP.cntsubFP_Disp(1)
 
-                Case 1
+                Case C_F終了
 
                     glngIni担当者 = .glngIni担当者   'プリント範囲・担当者取得
                     .Close()
                     Close()
 
-                Case 12
+                Case C_F実行
 
                     If fnc実行条件チェック() Then Sub処理実行()
 
@@ -117,7 +117,7 @@ Partial Public Class AutoRunBatchForm    'クラス定義'
 
         '■【最終仕入処理】'
         If bln結果 = True Then
-            If gintINI最終仕入Ref <> 0 Then
+            If gintINI最終仕入Ref <> C_OFF Then
                 bln結果 = Fnc最終仕入処理()
             End If
         End If
@@ -229,18 +229,18 @@ Partial Public Class AutoRunBatchForm    'クラス定義'
             .gPara基本(10).intGroup = 1
 
             Select Case mintAutoMode
-                Case 0, 2
+                Case AutoMode._通常, AutoMode._06時実行
                     '通常(日付From=日付To)'
                     .gPara基本(1).lngFrom = Replace(gFrmプリント範囲.txt日付From.Text, "/", "")
                     .gPara基本(1).lngTo = Replace(gFrmプリント範囲.txt日付From.Text, "/", "")
                     .gPara基本(1).blnWhereFlag = False
-                Case 1
+                Case AutoMode._通常Exe
                     '手動の場合、前日の夜間以降なので１日加算'
                     dtlDate = dtlDate.AddDays(1)
                     .gPara基本(1).lngFrom = Format(dtlDate, "yyyyMMdd")
                     .gPara基本(1).lngTo = Format(dtlDate, "yyyyMMdd")
                     .gPara基本(1).blnWhereFlag = False
-                Case 3
+                Case AutoMode._18時実行
                     If gintZaikoTsuikaDate = 1 Then '設定がある場合'
                         ' HHmm below 1200 means up to 11:59. From 12:00 the processed day moves
                         ' one day later.

@@ -396,7 +396,7 @@ Partial Public Class AutoRunBatchForm
             For intROW = 0 To intROW_CNT - 1
                 '個別処理
                 gFrmプリント範囲.CntFP.mcntFPintPbar(1) = intROW
-                gFrmプリント範囲.CntFP.cntsubFP_Disp(6)
+                gFrmプリント範囲.CntFP.cntsubFP_Disp(C_プログレスバー)
 
                 subRowData_Bumon_Genka91(.gudtOutTable_1.Rows(intROW))
             Next
@@ -536,7 +536,7 @@ Partial Public Class AutoRunBatchForm
             For intROW = 0 To intROW_CNT - 1
                 '個別処理
                 gFrmプリント範囲.CntFP.mcntFPintPbar(1) = intROW
-                gFrmプリント範囲.CntFP.cntsubFP_Disp(6)
+                gFrmプリント範囲.CntFP.cntsubFP_Disp(C_プログレスバー)
 
                 subRowData_Bumon_Genka(.gudtOutTable_1.Rows(intROW))
             Next

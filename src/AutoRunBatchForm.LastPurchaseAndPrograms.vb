@@ -176,10 +176,10 @@ Partial Public Class AutoRunBatchForm
             ' An empty command value or one other than 1, 2 or 3 gives interactive mode 0. Modes 1
             ' to 3 run the jobs at once and close both forms.
             If gudtCommandData(1).mstrConnand = vbNullString Then
-                mintAutoMode = 0
+                mintAutoMode = AutoMode._通常
                 .txt店舗From.Focus()
             ElseIf gudtCommandData(1).mstrConnand = "1" Then
-                mintAutoMode = 1
+                mintAutoMode = AutoMode._通常Exe
 
                 '実行
                 Call Sub処理実行()
@@ -189,7 +189,7 @@ Partial Public Class AutoRunBatchForm
                 .Close()
                 Me.Close()
             ElseIf gudtCommandData(1).mstrConnand = "2" Then
-                mintAutoMode = 2
+                mintAutoMode = AutoMode._06時実行
 
                 '実行
                 Call Sub処理実行()
@@ -198,7 +198,7 @@ Partial Public Class AutoRunBatchForm
                 .Close()
                 Me.Close()
             ElseIf gudtCommandData(1).mstrConnand = "3" Then
-                mintAutoMode = 3
+                mintAutoMode = AutoMode._18時実行
                 '実行
                 Call Sub処理実行()
 
@@ -206,7 +206,7 @@ Partial Public Class AutoRunBatchForm
                 .Close()
                 Me.Close()
             Else
-                mintAutoMode = 0
+                mintAutoMode = AutoMode._通常
                 .txt店舗From.Focus()
             End If
 
@@ -301,15 +301,15 @@ Partial Public Class AutoRunBatchForm
         Dim intGetDate As Integer
 
         Select Case mintAutoMode
-            Case 0, 2
+            Case AutoMode._通常, AutoMode._06時実行
                 ' The date text with its slashes removed is converted to an Integer, so after
                 ' removal it must be digits only. A yyyyMMdd value fits in an Integer.
                 intGetDate = Replace(gFrmプリント範囲.txt日付From.Text, "/", "")
-            Case 1
+            Case AutoMode._通常Exe
                 ' Mode 1 runs for the day after the entered date.
                 dtLastDate = dtLastDate.AddDays(1)
                 intGetDate = Format(dtLastDate, "yyyyMMdd")
-            Case 3    '検証レシートの発行条件品をオートで実行するとき 2020/07/23
+            Case AutoMode._18時実行    '検証レシートの発行条件品をオートで実行するとき 2020/07/23
                 ' Mode 3 ignores the entered date. Before noon (up to 1159) it runs for today, and
                 ' from 1200 on for tomorrow.
                 If CInt(Format(Now, "HHmm")) < 1200 Then
@@ -352,12 +352,12 @@ Partial Public Class AutoRunBatchForm
         Dim intGetDate As Integer
 
         Select Case mintAutoMode
-            Case 0, 2
+            Case AutoMode._通常, AutoMode._06時実行
                 intGetDate = Replace(gFrmプリント範囲.txt日付From.Text, "/", "")
-            Case 1
+            Case AutoMode._通常Exe
                 dtLastDate = dtLastDate.AddDays(1)
                 intGetDate = Format(dtLastDate, "yyyyMMdd")
-            Case 3    '検証レシートの発行条件品をオートで実行するとき 2020/07/23
+            Case AutoMode._18時実行    '検証レシートの発行条件品をオートで実行するとき 2020/07/23
                 If CInt(Format(Now, "HHmm")) < 1200 Then
                     intGetDate = Format(Now, "yyyyMMdd")
                 Else
@@ -397,12 +397,12 @@ Partial Public Class AutoRunBatchForm
         Dim intGetDate As Integer
 
         Select Case mintAutoMode
-            Case 0, 2
+            Case AutoMode._通常, AutoMode._06時実行
                 intGetDate = Replace(gFrmプリント範囲.txt日付From.Text, "/", "")
-            Case 1
+            Case AutoMode._通常Exe
                 dtLastDate = dtLastDate.AddDays(1)
                 intGetDate = Format(dtLastDate, "yyyyMMdd")
-            Case 3    '検証レシートの発行条件品をオートで実行するとき 2020/07/23
+            Case AutoMode._18時実行    '検証レシートの発行条件品をオートで実行するとき 2020/07/23
                 If CInt(Format(Now, "HHmm")) < 1200 Then
                     intGetDate = Format(Now, "yyyyMMdd")
                 Else
@@ -414,7 +414,7 @@ Partial Public Class AutoRunBatchForm
         With gobjH9704MK
             ' Both branches set auto-run, so this job always runs unattended. No store range is
             ' passed to it.
-            If mintAutoMode = 0 Then
+            If mintAutoMode = AutoMode._通常 Then
                 .PblnAutoRun = True
             Else
                 .PblnAutoRun = True
@@ -436,13 +436,13 @@ Partial Public Class AutoRunBatchForm
         '2013/04/18 オートモード追加 ------------ START ---
 
         Select Case mintAutoMode
-            Case 0, 2
+            Case AutoMode._通常, AutoMode._06時実行
                 ' Unlike the other jobs, the run date is kept in the class field mintGetDate.
                 mintGetDate = Replace(gFrmプリント範囲.txt日付From.Text, "/", "")
-            Case 1
+            Case AutoMode._通常Exe
                 dtLastDate = dtLastDate.AddDays(1)
                 mintGetDate = Format(dtLastDate, "yyyyMMdd")
-            Case 3    '検証レシートの発行条件品をオートで実行するとき 2020/07/23
+            Case AutoMode._18時実行    '検証レシートの発行条件品をオートで実行するとき 2020/07/23
                 If CInt(Format(Now, "HHmm")) < 1200 Then
                     mintGetDate = Format(Now, "yyyyMMdd")
                 Else
@@ -471,12 +471,12 @@ Partial Public Class AutoRunBatchForm
         Dim intGetDate As Integer
 
         Select Case mintAutoMode
-            Case 0, 2
+            Case AutoMode._通常, AutoMode._06時実行
                 intGetDate = Replace(gFrmプリント範囲.txt日付From.Text, "/", "")
-            Case 1
+            Case AutoMode._通常Exe
                 dtLastDate = dtLastDate.AddDays(1)
                 intGetDate = Format(dtLastDate, "yyyyMMdd")
-            Case 3    '検証レシートの発行条件品をオートで実行するとき 2020/07/23
+            Case AutoMode._18時実行    '検証レシートの発行条件品をオートで実行するとき 2020/07/23
                 If CInt(Format(Now, "HHmm")) < 1200 Then
                     intGetDate = Format(Now, "yyyyMMdd")
                 Else
@@ -488,7 +488,7 @@ Partial Public Class AutoRunBatchForm
 
         With gobj品番割引
             ' Only this job runs interactively in mode 0.
-            If mintAutoMode = 0 Then
+            If mintAutoMode = AutoMode._通常 Then
                 .PblnAutoRun = False
             Else
                 .PblnAutoRun = True

@@ -132,7 +132,7 @@ Partial Public Class AutoRunBatchForm
             '作業TBLをMpr作業TBLへセットする処理
             For Cnt = 0 To .gudtOutTable_1.Rows.Count - 1
                 gFrmプリント範囲.CntFP.mcntFPintPbar(1) = Cnt
-                gFrmプリント範囲.CntFP.cntsubFP_Disp(6)
+                gFrmプリント範囲.CntFP.cntsubFP_Disp(C_プログレスバー)
 
                 dROW = .gudtOutTable_1.Rows(Cnt)
                 subRowData_Syori(dROW)
@@ -297,12 +297,12 @@ Partial Public Class AutoRunBatchForm
         ' takes the day after the field, and AddDays rolls over month and year ends. Mode 3
         ' follows the clock. Any other mode keeps the previous mintGetDate.
         Select Case mintAutoMode
-            Case 0, 2
+            Case AutoMode._通常, AutoMode._06時実行
                 mintGetDate = Replace(gFrmプリント範囲.txt日付From.Text, "/", "")
-            Case 1
+            Case AutoMode._通常Exe
                 dwkdate = dtmSTKDATE.AddDays(1)
                 mintGetDate = Format(dwkdate, "yyyyMMdd")
-            Case 3
+            Case AutoMode._18時実行
                 dtmNow = Now
                 ' The HHmm text is compared as a number, so 1159 stays on today and 1200 or later
                 ' moves to the next day. The batch date therefore rolls forward at noon, not at
@@ -499,12 +499,12 @@ Partial Public Class AutoRunBatchForm
 
         ' Same date rule as Fnc予約売価変更処理, applied separately to mintBHNZAIHYO_GetDate.
         Select Case mintAutoMode
-            Case 0, 2
+            Case AutoMode._通常, AutoMode._06時実行
                 mintBHNZAIHYO_GetDate = Replace(gFrmプリント範囲.txt日付From.Text, "/", "")
-            Case 1
+            Case AutoMode._通常Exe
                 dwkdate = dtmSTKDATE.AddDays(1)
                 mintBHNZAIHYO_GetDate = Format(dwkdate, "yyyyMMdd")
-            Case 3
+            Case AutoMode._18時実行
                 dtmNow = Now
                 If Format(dtmNow, "HHmm") < 1200 Then
                     '00:00～11:59まで

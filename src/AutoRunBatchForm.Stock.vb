@@ -92,7 +92,7 @@ Partial Public Class AutoRunBatchForm
 
             For lngLoopC = 0 To gdtbMain.Rows.Count - 1
                 gFrmプリント範囲.CntFP.mcntFPintPbar(1) = lngLoopC + 1     'プログレスバー 現在行更新
-                gFrmプリント範囲.CntFP.cntsubFP_Disp(6) 'プログレスバー 変更データテーブル更新処理中表示
+                gFrmプリント範囲.CntFP.cntsubFP_Disp(C_プログレスバー) 'プログレスバー 変更データテーブル更新処理中表示
                 udtDataRow = gdtbMain.Rows(lngLoopC)              '在庫メイン情報設定
                 lngDataC = udtDataRow("TENPO")
                 ' When gintSyohnTenpoLock is 1 the range is 0 to 0, so only rows with store 0 pass
@@ -253,14 +253,14 @@ Partial Public Class AutoRunBatchForm
             Dim lngDataC As Integer
             Dim udtDataRow As DataRow
             gFrmプリント範囲.CntFP.mcntFPintPbar(0) = gdtbMain.Rows.Count             'プログレスバー 最大値セット
-            gFrmプリント範囲.CntFP.cntsubFP_Disp(6)
+            gFrmプリント範囲.CntFP.cntsubFP_Disp(C_プログレスバー)
             If .Fnc商品在庫_初期化() = True Then
                 '-----------------------------------------------------------------
                 '在庫メイン取得処理
                 '-----------------------------------------------------------------
                 For lngLoopC = 0 To gdtbMain.Rows.Count - 1
                     gFrmプリント範囲.CntFP.mcntFPintPbar(1) = lngLoopC + 1     'プログレスバー 現在行更新
-                    gFrmプリント範囲.CntFP.cntsubFP_Disp(6) 'プログレスバー 変更データテーブル更新処理中表示
+                    gFrmプリント範囲.CntFP.cntsubFP_Disp(C_プログレスバー) 'プログレスバー 変更データテーブル更新処理中表示
                     udtDataRow = gdtbMain.Rows(lngLoopC)              '在庫メイン情報設定
                     lngDataC = udtDataRow("TENPO")
                     ' And binds tighter than Or in VB, so this reads as (in range) Or TENPO = 0.
@@ -300,7 +300,7 @@ Partial Public Class AutoRunBatchForm
         Dim udtDataRow As DataRow
         For lngLoopC = 0 To gdtbMain.Rows.Count - 1
             gFrmプリント範囲.CntFP.mcntFPintPbar(1) = lngLoopC + 1     'プログレスバー 現在行更新
-            gFrmプリント範囲.CntFP.cntsubFP_Disp(6) 'プログレスバー 変更データテーブル更新処理中表示
+            gFrmプリント範囲.CntFP.cntsubFP_Disp(C_プログレスバー) 'プログレスバー 変更データテーブル更新処理中表示
             udtDataRow = gdtbMain.Rows(lngLoopC)              '在庫メイン情報設定
 
             With gobjBSyohn
@@ -341,14 +341,14 @@ Partial Public Class AutoRunBatchForm
         ' Modes 0 and 1 use the entered date. Mode 2 uses the day before it. Mode 3 uses yesterday
         ' before noon and today from noon on. Any other mode leaves lngRunDate at 0.
         Select Case mintAutoMode
-            Case 0, 1
+            Case AutoMode._通常, AutoMode._通常Exe
                 ' Removing the slashes turns yyyy/MM/dd text into a yyyyMMdd Integer. Text in any
                 ' other shape fails the conversion or gives a different number.
                 lngRunDate = Replace(gFrmプリント範囲.txt日付From.Text, "/", "")
-            Case 2
+            Case AutoMode._06時実行
                 dtmPrint_Day = dtmPrint_Day.AddDays(-1)
                 lngRunDate = Format(dtmPrint_Day, "yyyyMMdd")
-            Case 3
+            Case AutoMode._18時実行
                 If CInt(Format(Now, "HHmm")) < 1200 Then
                     lngRunDate = Format(Now.AddDays(-1), "yyyyMMdd")
                 Else
@@ -357,7 +357,7 @@ Partial Public Class AutoRunBatchForm
         End Select
 
         With gobjF1112MT
-            If mintAutoMode = 0 Then
+            If mintAutoMode = AutoMode._通常 Then
                 .PblnAutoRun = True
             Else
                 .PblnAutoRun = True
@@ -378,12 +378,12 @@ Partial Public Class AutoRunBatchForm
         Dim dtmPrint_Day As Date = gFrmプリント範囲.txt日付From.Text
         Dim lngRunDate As Integer
         Select Case mintAutoMode
-            Case 0, 1
+            Case AutoMode._通常, AutoMode._通常Exe
                 lngRunDate = Replace(gFrmプリント範囲.txt日付From.Text, "/", "")
-            Case 2
+            Case AutoMode._06時実行
                 dtmPrint_Day = dtmPrint_Day.AddDays(-1)
                 lngRunDate = Format(dtmPrint_Day, "yyyyMMdd")
-            Case 3
+            Case AutoMode._18時実行
                 If CInt(Format(Now, "HHmm")) < 1200 Then
                     lngRunDate = Format(Now.AddDays(-1), "yyyyMMdd")
                 Else
@@ -412,12 +412,12 @@ Partial Public Class AutoRunBatchForm
         gFrmプリント範囲.CntFP.mcntFPstrMsg = "データ取得中です。"   'データ取得メッセージ表示
         gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
         Select Case mintAutoMode
-            Case 0, 1
+            Case AutoMode._通常, AutoMode._通常Exe
                 lngRunDate = Replace(gFrmプリント範囲.txt日付From.Text, "/", "")
-            Case 2
+            Case AutoMode._06時実行
                 dtmPrint_Day = dtmPrint_Day.AddDays(-1)
                 lngRunDate = Format(dtmPrint_Day, "yyyyMMdd")
-            Case 3
+            Case AutoMode._18時実行
                 If CInt(Format(Now, "HHmm")) < 1200 Then
                     lngRunDate = Format(Now.AddDays(-1), "yyyyMMdd")
                 Else
