@@ -8,7 +8,7 @@ Partial Public Class AutoRunBatchForm    'クラス定義'
     ''' <summary>
     ''' Dispatches on a function-key code. 17 opens the settings dialog, 1 hands back the staff code
     ''' and closes both forms, and 12 runs the batch. The progress bar, the message and the four
-    ''' ribbon flags are cleared before every code, including codes that match no case.
+    ''' radio button flags are cleared before every code, including codes that match no case.
     ''' </summary>
     Private Sub gFrmプリント範囲_Out(ByVal e As Integer)
 
